@@ -599,10 +599,11 @@ Public Class MainForm
             result = OpenFileDialog1.ShowDialog
             If result = DialogResult.OK Then
                 FolderText.Text = OpenFileDialog1.FileName
-                ' i counts the characters from the last backslash to the end. For "C:\fw\a.bin"
-                ' (11 chars, last "\" at position 6), i = 6 and the folder is "C:\fw". Like the
-                ' folder-mode path, it has no trailing backslash.
-                Dim i As Integer = Len(FolderText.Text) - (InStrRev(FolderText.Text, "\") - 1)
+                ' i counts the characters from the last directory separator ("\" on Windows, "/"
+                ' under Mono) to the end. For "C:\fw\a.bin" (11 chars, last "\" at position 6),
+                ' i = 6 and the folder is "C:\fw". Like the folder-mode path, it has no trailing
+                ' separator.
+                Dim i As Integer = Len(FolderText.Text) - (InStrRev(FolderText.Text, IO.Path.DirectorySeparatorChar) - 1)
                 m_bootFolder = Microsoft.VisualBasic.Left(FolderText.Text, Len(FolderText.Text) - i)
                 m_bootFolderSelected = True
                 m_fileListOk = GetBootFiles()
