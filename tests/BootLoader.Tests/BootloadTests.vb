@@ -1,19 +1,5 @@
 Public Class BootloadTests
-    Private Const END_OF_FILE_RECORD As Byte = &H1
     Private Shared ReadOnly BackTo19200 As Byte() = {&H8, 19}
-
-    ''' <summary>What the instrument takes in the load phase: each follow-on file less its last
-    ''' byte, the last file whole, END_OF_FILE_RECORD and the baud-rate record back to 19.</summary>
-    Private Shared Function LoadPhase(ByVal ParamArray files As String()) As Byte()
-        Dim expected As New List(Of Byte)
-        For Each name As String In files
-            Dim data As Byte() = Firmware.Content(name)
-            expected.AddRange(If(name Is files.Last(), data, data.Take(data.Length - 1)))
-        Next
-        expected.Add(END_OF_FILE_RECORD)
-        expected.AddRange(BackTo19200)
-        Return expected.ToArray()
-    End Function
 
     <Fact>
     Public Sub StartBootloadSendsTheLoaderAndEveryFile()
@@ -25,7 +11,7 @@ Public Class BootloadTests
             Assert.Equal("OPERATION COMPLETE", bench.Form.StatusText.Text)
             bench.WaitForInstrument("Wrote")
             Assert.Equal(Firmware.Content("BOOTLOAD.AXF"), bench.TakenFile("loader.bin"))
-            Assert.Equal(LoadPhase("STING_FL.AXF", "DSPCODEC.AXF", "TIGFISH.AXF"), bench.TakenFile("load.bin"))
+            Assert.Equal(Firmware.LoadPhase("STING_FL.AXF", "DSPCODEC.AXF", "TIGFISH.AXF"), bench.TakenFile("load.bin"))
             Assert.Equal(19200, bench.Port.BaudRate)
         End Using
     End Sub
@@ -40,7 +26,7 @@ Public Class BootloadTests
             Assert.Equal("OPERATION COMPLETE", bench.Form.StatusText.Text)
             bench.WaitForInstrument("Wrote")
             Assert.Equal(Firmware.Content("FL_LOAD.BIN"), bench.TakenFile("loader.bin"))
-            Assert.Equal(LoadPhase("QUART_FL.BIN"), bench.TakenFile("load.bin"))
+            Assert.Equal(Firmware.LoadPhase("QUART_FL.BIN"), bench.TakenFile("load.bin"))
         End Using
 
         ' An unknown answer, and no answer at all: nothing is sent and the user may try again.

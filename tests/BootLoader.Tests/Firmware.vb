@@ -17,4 +17,16 @@ Friend Module Firmware
         data(0) = &HEE
         Return data
     End Function
+
+    ''' <summary>What the instrument takes in the load phase: each follow-on file less its last
+    ''' byte, the last file whole, END_OF_FILE_RECORD and the baud-rate record back to 19.</summary>
+    Public Function LoadPhase(ByVal ParamArray files As String()) As Byte()
+        Dim expected As New List(Of Byte)
+        For Each name As String In files
+            Dim data As Byte() = Content(name)
+            expected.AddRange(If(name Is files.Last(), data, data.Take(data.Length - 1)))
+        Next
+        expected.AddRange({&H1, &H8, 19})
+        Return expected.ToArray()
+    End Function
 End Module

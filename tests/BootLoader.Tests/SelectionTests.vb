@@ -53,7 +53,7 @@ Public Class SelectionTests
             Assert.Equal("OPERATION COMPLETE", bench.Form.StatusText.Text)
             bench.WaitForInstrument("Wrote")
             Assert.Equal(Firmware.Content("BOOTLOAD.BIN"), bench.TakenFile("loader.bin"))
-            Assert.Equal(Firmware.Content("FIRMWARE.BIN").Concat({&H1, &H8, 19}), bench.TakenFile("load.bin"))
+            Assert.Equal(Firmware.LoadPhase("FIRMWARE.BIN"), bench.TakenFile("load.bin"))
         End Using
     End Sub
 End Class
