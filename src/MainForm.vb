@@ -21,6 +21,7 @@ Public Class MainForm
     'Flash Status after erase
     Private Const ERASE_FINISHED As Byte = &HC6
     Private Const ERASE_FAILED As Byte = &HE7
+    Private Const ERASE_TIMEOUT As Integer = 60000 'ms to wait for the erase status
 
     'Send File Types
     Private Const LOAD_TYPE As Integer = 1
@@ -253,6 +254,7 @@ Public Class MainForm
         SelFolderBtn.Enabled = False
         Program.Enabled = False
         ExitToolStripMenuItem.Enabled = False
+        cmbModel.Enabled = False
 
         'Check to see if instrument is in bootload mode
         If (modelNumber = "ML243xx") Then
@@ -277,6 +279,7 @@ Public Class MainForm
             Me.CloseComPort()
             Program.Enabled = Me.ProgramBtnEnable
             ExitToolStripMenuItem.Enabled = True
+            cmbModel.Enabled = True
             Exit Sub
         End Try
 
@@ -299,6 +302,7 @@ Public Class MainForm
                 SelFolderBtn.Enabled = True
                 Program.Enabled = True
                 ExitToolStripMenuItem.Enabled = True
+                cmbModel.Enabled = True
                 Exit Sub
             End If
         Catch
@@ -308,6 +312,7 @@ Public Class MainForm
             SelFolderBtn.Enabled = True
             Program.Enabled = True
             ExitToolStripMenuItem.Enabled = True
+            cmbModel.Enabled = True
             Exit Sub
         End Try
 
@@ -318,6 +323,7 @@ Public Class MainForm
             SelFolderBtn.Enabled = True
             Program.Enabled = True
             ExitToolStripMenuItem.Enabled = True
+            cmbModel.Enabled = True
             Exit Sub
         End If
 
@@ -325,62 +331,74 @@ Public Class MainForm
         ' cancels and Exit stays disabled.
         m_bootloading = True
 
-        'Send the bootload loader program
-        Me.UpdateStatus("Sending loader file...")
-        returnVal = Me.SendFile(programFile, SEND_TYPE, False)
-        If returnVal <> SUCCESS Then
-            ComPortList.Enabled = True
-            SelFolderBtn.Enabled = True
-            Program.Enabled = True
-            ExitToolStripMenuItem.Enabled = True
-            m_bootloading = False
-            Exit Sub
-
-        End If
-        Me.UpdateStatus("Waiting for loader to start...")
-        ' The loader gets this long to start before the baud rate command is sent.
-        System.Threading.Thread.Sleep(2000)
-
-        'Switch processing side to the bootload loader
-        Me.SetBaudRate(BaudRates.Baud_57600)
-        blVal = m_fileList.GetLength(0)
-
-        'The first files are typically loaded to flash on the 16-bit processor.
-        'The last file is typically to be loaded to ram on the 32-bit processor
-        index = 1
-        For Each programFile In m_fileList
-            If index = blVal Then
-                nextFl = False
-            Else
-                nextFl = True
-            End If
-            returnVal = SendFile(m_fileList(index - 1), LOAD_TYPE, nextFl)
+        Try
+            'Send the bootload loader program
+            Me.UpdateStatus("Sending loader file...")
+            returnVal = Me.SendFile(programFile, SEND_TYPE, False)
             If returnVal <> SUCCESS Then
-                Exit For
-            End If
-            index = index + 1
-        Next
+                ComPortList.Enabled = True
+                SelFolderBtn.Enabled = True
+                Program.Enabled = True
+                ExitToolStripMenuItem.Enabled = True
+                cmbModel.Enabled = True
+                m_bootloading = False
+                Exit Sub
 
-        ' Sent at 57600 whether or not the files succeeded, so the instrument and the port both
-        ' return to 19200.
-        Me.SetBaudRate(BaudRates.Baud_19200)
-        If returnVal = SUCCESS Then
-            Me.UpdateStatus("OPERATION COMPLETE")
-        Else
+            End If
+            Me.UpdateStatus("Waiting for loader to start...")
+            ' The loader gets this long to start before the baud rate command is sent.
+            System.Threading.Thread.Sleep(2000)
+
+            'Switch processing side to the bootload loader
+            Me.SetBaudRate(BaudRates.Baud_57600)
+            blVal = m_fileList.GetLength(0)
+
+            'The first files are typically loaded to flash on the 16-bit processor.
+            'The last file is typically to be loaded to ram on the 32-bit processor
+            index = 1
+            For Each programFile In m_fileList
+                If index = blVal Then
+                    nextFl = False
+                Else
+                    nextFl = True
+                End If
+                returnVal = SendFile(m_fileList(index - 1), LOAD_TYPE, nextFl)
+                If returnVal <> SUCCESS Then
+                    Exit For
+                End If
+                index = index + 1
+            Next
+
+            ' Sent at 57600 whether or not the files succeeded, so the instrument and the port both
+            ' return to 19200.
+            Me.SetBaudRate(BaudRates.Baud_19200)
+            If returnVal = SUCCESS Then
+                Me.UpdateStatus("OPERATION COMPLETE")
+            Else
+                Me.UpdateStatus("OPERATION FAILED")
+            End If
+        Catch ex As Exception
+            ' A port or file error ends the transfer. The port is closed and set back to 19200, so
+            ' that choosing it again allows another try.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Com Port Error")
             Me.UpdateStatus("OPERATION FAILED")
-        End If
+            Me.CloseComPort()
+            m_comPort.BaudRate = 19200
+        End Try
 
         ComPortList.Enabled = True
         SelFolderBtn.Enabled = True
-        Program.Enabled = True
+        Program.Enabled = Me.ProgramBtnEnable
         ExitToolStripMenuItem.Enabled = True
+        cmbModel.Enabled = True
         m_bootloading = False
 
     End Sub
 
     ''' <summary>
-    ''' Returns SUCCESS, or FAILURE when the erase is refused. Exceptions from File.Open, ReadByte
-    ''' or a serial write are not caught here and reach the caller.
+    ''' Returns SUCCESS, or FAILURE when the erase is refused or not answered. Exceptions from
+    ''' File.Open, ReadByte or a serial write are not caught here and reach the caller; the file is
+    ''' closed either way.
     ''' </summary>
     Private Function SendFile(ByVal filename As String, ByVal fileType As Integer, ByVal followOn As Boolean) As Integer
 
@@ -394,99 +412,108 @@ Public Class MainForm
         Dim bytesInBuf As Integer
         Dim progBuf(PROG_BUF_SIZE - 1) As Byte
         Dim [Continue] As Boolean = True
+        Dim eraseWait As Integer = 0
 
         'Open File and get size
         fHandle = IO.File.Open(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
-        'Display file name
-        Me.CurrentFileText.Text = System.IO.Path.GetFileName(filename)
+        Try
+            'Display file name
+            Me.CurrentFileText.Text = System.IO.Path.GetFileName(filename)
 
-        fileSize = fHandle.Length
-        If followOn = True Then
-            ' When another file follows, the last byte of this file is held back. Only the final
-            ' file is sent at its full length, and then it is closed with SendEOF.
-            fileSize = fileSize - 1
-        End If
-        Me.CurrentFileSizeText.Text = fileSize
+            fileSize = fHandle.Length
+            If followOn = True Then
+                ' When another file follows, the last byte of this file is held back. Only the final
+                ' file is sent at its full length, and then it is closed with SendEOF.
+                fileSize = fileSize - 1
+            End If
+            Me.CurrentFileSizeText.Text = fileSize
 
-        'Erase flash must be done with quartet fl loader
-        'Send erase command
-        If fileType = LOAD_TYPE Then
-            Me.UpdateStatus("Erasing flash...")
+            'Erase flash must be done with quartet fl loader
+            'Send erase command
+            If fileType = LOAD_TYPE Then
+                Me.UpdateStatus("Erasing flash...")
 
-            ' For a load file, the first two bytes are the erase command and are sent before any
-            ' data. They are taken off the count. For example, a 10,000-byte file with a follow-on
-            ' streams 10,000 - 1 - 2 = 9,997 bytes.
-            For ii = 0 To 1
-                eraseCmd(ii) = fHandle.ReadByte()
-            Next
-            m_comPort.Write(eraseCmd, 0, 2)
-            fileSize = fileSize - 2
+                ' For a load file, the first two bytes are the erase command and are sent before any
+                ' data. They are taken off the count. For example, a 10,000-byte file with a follow-on
+                ' streams 10,000 - 1 - 2 = 9,997 bytes.
+                For ii = 0 To 1
+                    eraseCmd(ii) = fHandle.ReadByte()
+                Next
+                m_comPort.Write(eraseCmd, 0, 2)
+                fileSize = fileSize - 2
 
-            'Get response indicating erase status
-            While [Continue]
-                Try
-                    m_comPort.Read(bootResponse, 0, 1)
-                    If bootResponse(0) = ERASE_FINISHED Then
-                        [Continue] = False
-                    ElseIf bootResponse(0) <> ERASE_FINISHED Then
-                        MsgBox("Failed to erase flash.  Restart instrument.", MsgBoxStyle.Exclamation, "Programming Error")
-                        Me.UpdateStatus("COMMS ERROR")
+                'Get response indicating erase status
+                While [Continue]
+                    Try
+                        m_comPort.Read(bootResponse, 0, 1)
+                        If bootResponse(0) = ERASE_FINISHED Then
+                            [Continue] = False
+                        ElseIf bootResponse(0) <> ERASE_FINISHED Then
+                            MsgBox("Failed to erase flash.  Restart instrument.", MsgBoxStyle.Exclamation, "Programming Error")
+                            Me.UpdateStatus("COMMS ERROR")
 
-                        fHandle.Close()
-                        Return (FAILURE)
+                            fHandle.Close()
+                            Return (FAILURE)
 
-                    End If
-                Catch ex As TimeoutException
-
-                End Try
-            End While
-
-        End If
-
-        'Show progress bar
-        If fileType = LOAD_TYPE Then
-            Me.LoadProgressBar.Visible = True
-            ' Maximum is set after the erase bytes are removed, so FileGroupTotalCnt never exceeds
-            ' it. The bar moves only at each full 1024-byte block. A 2,500-byte file stops at
-            ' 2,048 before the bar is hidden.
-            Me.LoadProgressBar.Maximum = fileSize
-            Me.LoadProgressBar.Value = 0
-        End If
-
-        'Send <fileType> file
-        If fileType = LOAD_TYPE Then
-            fileGroup = "Programming flash"
-        Else
-            fileGroup = "Sending loader program"
-        End If
-        Me.UpdateStatus(String.Format("{0}...", fileGroup))
-
-        bytesInBuf = 0
-        FileGroupTotalCnt = 0
-        For ii = 1 To fileSize
-            progBuf(bytesInBuf) = fHandle.ReadByte()
-            bytesInBuf = bytesInBuf + 1
-            FileGroupTotalCnt = FileGroupTotalCnt + 1
-
-            If bytesInBuf = PROG_BUF_SIZE Then
-                Me.UpdateStatus(String.Format("{0} {1:D}", fileGroup, FileGroupTotalCnt))
-                m_comPort.Write(progBuf, 0, bytesInBuf)
-                bytesInBuf = 0
-                If fileType = LOAD_TYPE Then
-                    Me.LoadProgressBar.Value = FileGroupTotalCnt
-                End If
+                        End If
+                    Catch ex As TimeoutException
+                        ' Each read waits ReadTimeout; the erase gets ERASE_TIMEOUT in all.
+                        eraseWait = eraseWait + m_comPort.ReadTimeout
+                        If eraseWait >= ERASE_TIMEOUT Then
+                            MsgBox("No response to erase command.  Restart instrument.", MsgBoxStyle.Exclamation, "Comms Error")
+                            Me.UpdateStatus("COMMS ERROR")
+                            Return (FAILURE)
+                        End If
+                    End Try
+                End While
 
             End If
-        Next
 
-        'Send any remaining data
-        If bytesInBuf > 0 Then
-            m_comPort.Write(progBuf, 0, bytesInBuf)
-        End If
+            'Show progress bar
+            If fileType = LOAD_TYPE Then
+                Me.LoadProgressBar.Visible = True
+                ' Maximum is set after the erase bytes are removed, so FileGroupTotalCnt never exceeds
+                ' it. The bar moves only at each full 1024-byte block. A 2,500-byte file stops at
+                ' 2,048 before the bar is hidden.
+                Me.LoadProgressBar.Maximum = fileSize
+                Me.LoadProgressBar.Value = 0
+            End If
 
-        'close file
-        fHandle.Close()
+            'Send <fileType> file
+            If fileType = LOAD_TYPE Then
+                fileGroup = "Programming flash"
+            Else
+                fileGroup = "Sending loader program"
+            End If
+            Me.UpdateStatus(String.Format("{0}...", fileGroup))
+
+            bytesInBuf = 0
+            FileGroupTotalCnt = 0
+            For ii = 1 To fileSize
+                progBuf(bytesInBuf) = fHandle.ReadByte()
+                bytesInBuf = bytesInBuf + 1
+                FileGroupTotalCnt = FileGroupTotalCnt + 1
+
+                If bytesInBuf = PROG_BUF_SIZE Then
+                    Me.UpdateStatus(String.Format("{0} {1:D}", fileGroup, FileGroupTotalCnt))
+                    m_comPort.Write(progBuf, 0, bytesInBuf)
+                    bytesInBuf = 0
+                    If fileType = LOAD_TYPE Then
+                        Me.LoadProgressBar.Value = FileGroupTotalCnt
+                    End If
+
+                End If
+            Next
+
+            'Send any remaining data
+            If bytesInBuf > 0 Then
+                m_comPort.Write(progBuf, 0, bytesInBuf)
+            End If
+        Finally
+            'close file
+            fHandle.Close()
+        End Try
 
         'Send end of file
         If fileType = LOAD_TYPE Then
@@ -680,6 +707,12 @@ Public Class MainForm
             SelFolderBtn.Enabled = True
         Else
             SelFolderBtn.Enabled = False
+        End If
+
+        ' A folder already chosen is checked again for this model's files.
+        If m_bootFolderSelected Then
+            m_fileListOk = GetBootFiles()
+            Program.Enabled = Me.ProgramBtnEnable
         End If
     End Sub
 End Class

@@ -4,7 +4,7 @@
 ' took: the loader in loader.bin and the load phase in load.bin of the folder it is given.
 ' Usage: mono Instrument.exe LINE FOLDER [BOOTLOAD_ANSWER] [ERASE_ANSWER]
 ' The answers are bytes such as &HD7; they are &HB5 (C165_BOOTLOAD) and &HC6 (ERASE_FINISHED)
-' when not given.
+' when not given. An ERASE_ANSWER of none leaves the erase command unanswered.
 Imports System.IO.Ports
 
 Module Instrument
@@ -14,7 +14,8 @@ Module Instrument
         Dim bootloadAnswer As Byte = &HB5
         Dim eraseAnswer As Byte = &HC6
         If args.Length > 2 Then bootloadAnswer = CByte(args(2))
-        If args.Length > 3 Then eraseAnswer = CByte(args(3))
+        Dim answersErase As Boolean = args.Length < 4 OrElse args(3) <> "none"
+        If args.Length > 3 And answersErase Then eraseAnswer = CByte(args(3))
 
         Dim port As New SerialPort(args(0), 19200, Parity.None, 8, StopBits.One)
         ' A second of quiet ends what the instrument takes in one go.
@@ -49,7 +50,7 @@ Module Instrument
                     ' 19, 38 and 57 stand for 19200, 38400 and 57600.
                     port.BaudRate = (rate \ 19) * 19200
                     Console.WriteLine("Set the line to {0} baud", port.BaudRate)
-                Else
+                ElseIf answersErase Then
                     port.Write({eraseAnswer}, 0, 1)
                     Console.WriteLine("Answered the erase command with &H{0:X2}", eraseAnswer)
                 End If

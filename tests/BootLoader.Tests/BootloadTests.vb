@@ -51,17 +51,20 @@ Public Class BootloadTests
             Assert.Equal("File Error: Firmware file(s) missing in this folder.", bench.Messages.Last())
         End Using
 
-        ' ERASE_FAILED: the load stops and both ends go back to 19200.
-        Using bench As New Bench()
-            bench.StartInstrument("&HB5", "&HE7")
-            bench.ChooseModelAndFolder("ML248xA")
-            bench.StartBootload()
-            Assert.Equal("OPERATION FAILED", bench.Form.StatusText.Text)
-            Assert.Equal("Programming Error: Failed to erase flash.  Restart instrument.", bench.Messages.Last())
-            Assert.Equal(19200, bench.Port.BaudRate)
-            bench.WaitForInstrument("Wrote")
-            Assert.Equal(Firmware.Content("STING_FL.AXF").Take(2).Concat(BackTo19200), bench.TakenFile("load.bin"))
-        End Using
+        ' ERASE_FAILED, and no erase answer within a minute: the load stops and both ends go back
+        ' to 19200.
+        For Each answer As String In {"&HE7", "none"}
+            Using bench As New Bench()
+                bench.StartInstrument("&HB5", answer)
+                bench.ChooseModelAndFolder("ML248xA")
+                bench.StartBootload()
+                Assert.Equal("OPERATION FAILED", bench.Form.StatusText.Text)
+                Assert.Equal(If(answer = "none", "Comms Error: No response to erase command.  Restart instrument.", "Programming Error: Failed to erase flash.  Restart instrument."), bench.Messages.Last())
+                Assert.Equal(19200, bench.Port.BaudRate)
+                bench.WaitForInstrument("Wrote")
+                Assert.Equal(Firmware.Content("STING_FL.AXF").Take(2).Concat(BackTo19200), bench.TakenFile("load.bin"))
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -70,7 +73,7 @@ Public Class BootloadTests
             Dim refused As Boolean = False
             bench.DuringTransfer = Sub()
                                        bench.Form.Close()
-                                       refused = bench.Form.Visible And Not bench.Form.ExitToolStripMenuItem.Enabled
+                                       refused = bench.Form.Visible And Not (bench.Form.ExitToolStripMenuItem.Enabled Or bench.Form.cmbModel.Enabled)
                                    End Sub
             bench.StartInstrument()
             bench.ChooseModelAndFolder("ML243xx")
@@ -81,6 +84,24 @@ Public Class BootloadTests
             bench.Form.ExitToolStripMenuItem.PerformClick()
             Assert.False(bench.Form.Visible)
             Assert.False(bench.Port.IsOpen)
+        End Using
+
+        ' The port fails during the transfer: it ends, and the port, closed and back at 19200,
+        ' may be chosen again.
+        Using bench As New Bench()
+            bench.DuringTransfer = Sub()
+                                       bench.DuringTransfer = Nothing
+                                       bench.Port.Close()
+                                   End Sub
+            bench.StartInstrument()
+            bench.ChooseModelAndFolder("ML243xx")
+            bench.StartBootload()
+            Assert.Equal("OPERATION FAILED", bench.Form.StatusText.Text)
+            Assert.StartsWith("Com Port Error: ", bench.Messages.Last())
+            Assert.Equal(19200, bench.Port.BaudRate)
+            Assert.True(bench.Form.ComPortList.Enabled And bench.Form.ExitToolStripMenuItem.Enabled)
+            bench.Form.Close()
+            Assert.False(bench.Form.Visible)
         End Using
     End Sub
 End Class

@@ -13,6 +13,12 @@ Public Class SelectionTests
                 bench.Choose(bench.Folder(model, files.Last()))
                 Assert.False(bench.Form.Program.Enabled, model)
             Next
+
+            ' Another model checks the chosen folder again for its own files.
+            bench.ChooseModelAndFolder("ML248xA")
+            bench.ChooseModel("ML243xx")
+            Assert.Equal("File Error: Firmware file missing in this folder.", bench.Messages.Last())
+            Assert.False(bench.Form.Program.Enabled)
         End Using
     End Sub
 
