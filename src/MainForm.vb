@@ -246,8 +246,8 @@ Public Class MainForm
         Dim programFile As String
         Dim index As Integer
         Dim returnVal As Integer = 0
-        Dim blVal As Integer
-        Dim nextFl As Boolean
+        Dim fileCount As Integer
+        Dim followOn As Boolean
 
         'Disable buttons
         ComPortList.Enabled = False
@@ -351,18 +351,18 @@ Public Class MainForm
 
             'Switch processing side to the bootload loader
             Me.SetBaudRate(BaudRates.Baud_57600)
-            blVal = m_fileList.GetLength(0)
+            fileCount = m_fileList.GetLength(0)
 
             'The first files are typically loaded to flash on the 16-bit processor.
             'The last file is typically to be loaded to ram on the 32-bit processor
             index = 1
             For Each programFile In m_fileList
-                If index = blVal Then
-                    nextFl = False
+                If index = fileCount Then
+                    followOn = False
                 Else
-                    nextFl = True
+                    followOn = True
                 End If
-                returnVal = SendFile(m_fileList(index - 1), LOAD_TYPE, nextFl)
+                returnVal = SendFile(m_fileList(index - 1), LOAD_TYPE, followOn)
                 If returnVal <> SUCCESS Then
                     Exit For
                 End If
