@@ -245,7 +245,7 @@ Public Class MainForm
         Dim bootResponse(1) As Byte
         Dim programFile As String
         Dim index As Integer
-        Dim returnVal As Integer = 0
+        Dim returnVal As Integer = SUCCESS
         Dim fileCount As Integer
         Dim followOn As Boolean
 
