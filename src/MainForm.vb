@@ -215,12 +215,11 @@ Public Class MainForm
     End Sub
 
     Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim c As ComPortNameComparer = New ComPortNameComparer()
         Dim portNames As String()
 
         Try
             portNames = SerialPort.GetPortNames
-            Array.Sort(portNames, c)
+            Array.Sort(portNames, New ComPortNameComparer())
             ComPortList.Items.AddRange(portNames)
             Me.InitComPort()
         Catch ex As Exception
@@ -585,13 +584,12 @@ Public Class MainForm
     End Sub
 
     Private Sub ComPortList_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComPortList.DropDown
-        Dim c As ComPortNameComparer = New ComPortNameComparer()
         Dim portNames As String()
 
         Try
             ' Ports are re-read on each drop-down so ones added after start-up appear.
             portNames = SerialPort.GetPortNames
-            Array.Sort(portNames, c)
+            Array.Sort(portNames, New ComPortNameComparer())
             ComPortList.Items.Clear()
             ComPortList.Items.AddRange(portNames)
 
